@@ -1,0 +1,101 @@
+using System;
+using System.ComponentModel;
+using System.Windows.Forms;
+
+namespace BrireLor
+{
+    public class ElmevelKeyActiveComboBox : ComboBox
+    {
+        private System.ComponentModel.IContainer components = null;
+
+        public ElmevelKeyActiveComboBox()
+        {
+            System.Boolean isInDesignMode = ElmevelProperties.IsInDesignMode();
+
+            if (isInDesignMode == false)
+            {
+                // This is true only when the domain name starts with "ELMEVEL", in any case;
+                // IndexOf returns 0 then and -1 when absent.
+                isInDesignMode = System.String.Equals(AppDomain.CurrentDomain.FriendlyName.ToUpper().IndexOf("ELMEVEL"), 0);
+
+                // When neither check matches, both flags stay false, so every key falls through to
+                // the base handler, and components stays null.
+                if (isInDesignMode == false)
+                    return;
+            }
+
+            InitializeComponent();
+
+            ElmevelEnterEnabled = true;
+            ElmevelPageUpPageDownEnabled = true;
+        }
+
+        System.Boolean _enterEnabled;
+        [CategoryAttribute("ElmevelProperties")]
+        public System.Boolean ElmevelEnterEnabled
+        {
+            get
+            {
+                return _enterEnabled;
+            }
+            set
+            {
+                _enterEnabled = value;
+            }
+        }
+
+        System.Boolean _pageUpPageDownEnabled;
+        [CategoryAttribute("ElmevelProperties")]
+        public System.Boolean ElmevelPageUpPageDownEnabled
+        {
+            get
+            {
+                return _pageUpPageDownEnabled;
+            }
+            set
+            {
+                _pageUpPageDownEnabled = value;
+            }
+        }
+
+        protected override void OnKeyDown(System.Windows.Forms.KeyEventArgs e)
+        {
+            if (e.KeyCode == Keys.Return && ElmevelEnterEnabled == true)
+            {
+                SendKeys.Send("{TAB}");
+                // Suppressing the key keeps the combo box from also acting on it.
+                e.SuppressKeyPress = true;
+            }
+            else if (e.KeyCode == Keys.Next && ElmevelPageUpPageDownEnabled == true)
+            {
+                // Page Down would otherwise change the selected item; here it only moves focus
+                // forward.
+                SendKeys.Send("{TAB}");
+                e.SuppressKeyPress = true;
+            }
+            else if (e.KeyCode == Keys.Prior && ElmevelPageUpPageDownEnabled == true)
+            {
+                // The "+" prefix adds Shift, so focus moves to the previous control in tab order.
+                SendKeys.Send("+{TAB}");
+                e.SuppressKeyPress = true;
+            }
+            else
+                base.OnKeyDown(e);
+        }
+
+        protected override void Dispose(bool disposing)
+        {
+            // components is null when the constructor returned early.
+            if (disposing && (components != null))
+            {
+                components.Dispose();
+            }
+            base.Dispose(disposing);
+        }
+
+        private void InitializeComponent()
+        {
+            this.components = new System.ComponentModel.Container();
+        }
+    }
+}
