@@ -59,6 +59,19 @@ namespace EvvaNex
         #region balfsdf
         public void insert(ElmevelEntitiyFields[] inSalary)
         {
+            // The fields replace the parameters; AUTOINCREMENT is left to the database, as in
+            // ElmevelDAO.insert.
+            _parameters.Clear();
+            foreach (var item in inSalary)
+            {
+                if (item.type == ElmevelDatabaseFieldTypes.AUTOINCREMENT)
+                    continue;
+
+                if (item.isQuotationNeed)
+                    fieldsAdd(item.name, string.Format("{0}", item.value));
+                else addParameters(item.name, string.Format("{0}", item.value));
+            }
+            insert();
         }
 
         public bool insert()

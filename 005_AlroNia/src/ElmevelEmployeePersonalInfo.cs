@@ -31,11 +31,11 @@ namespace AlroNia
             // are the text lengths and the last value is each field's default. mID starts at -1
             // until a saved id is read back.
             this.fileds = new ElmevelEntitiyFields[]{
-                new ElmevelEntitiyFields("mID",ElmevelDatabaseFieldTypes.tLong,0,-1),
-                new ElmevelEntitiyFields("mName",ElmevelDatabaseFieldTypes.tText,30,""),
-                new ElmevelEntitiyFields("mFamily",ElmevelDatabaseFieldTypes.tText,30,"-ناشناس-"),
-                new ElmevelEntitiyFields("mPicture",ElmevelDatabaseFieldTypes.tText,255,""),
-                new ElmevelEntitiyFields("mDateUser",ElmevelDatabaseFieldTypes.tText,50,"")
+                new ElmevelEntitiyFields("mID",ElmevelDatabaseFieldTypes.AUTOINCREMENT,0,-1),
+                new ElmevelEntitiyFields("mName",ElmevelDatabaseFieldTypes.VARCHAR,30,""),
+                new ElmevelEntitiyFields("mFamily",ElmevelDatabaseFieldTypes.VARCHAR,30,"-ناشناس-"),
+                new ElmevelEntitiyFields("mPicture",ElmevelDatabaseFieldTypes.VARCHAR,255,""),
+                new ElmevelEntitiyFields("mDateUser",ElmevelDatabaseFieldTypes.VARCHAR,50,"")
             };
         }
 
