@@ -58,6 +58,7 @@ Partial Class date_grid
         DataGridViewCellStyle127.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!)
         DataGridViewCellStyle127.ForeColor = System.Drawing.Color.Black
         DataGridViewCellStyle127.SelectionBackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(128, Byte), Integer))
+        Me.DataGridView2.AllowUserToAddRows = False
         Me.DataGridView2.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle127
         Me.DataGridView2.BackgroundColor = System.Drawing.SystemColors.ActiveCaptionText
         Me.DataGridView2.BorderStyle = System.Windows.Forms.BorderStyle.None
@@ -92,7 +93,7 @@ Partial Class date_grid
         DataGridViewCellStyle128.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
         Me.DataGridView2.RowHeadersDefaultCellStyle = DataGridViewCellStyle128
         Me.DataGridView2.RowHeadersVisible = False
-        Me.DataGridView2.RowTemplate.Height = 16
+        Me.DataGridView2.RowTemplate.Height = 18
         '
         'ziro
         '

@@ -101,7 +101,7 @@ Public Class date_grid
         Next
         Dim b As Integer
         ' Removes one row fewer than RowCount, so exactly one row is left before the rows below
-        ' are added.
+        ' are added; the first time there is none yet.
         For b = 0 To DataGridView2.RowCount - 2
             Try
                 DataGridView2.Rows.RemoveAt(0)
@@ -109,6 +109,7 @@ Public Class date_grid
 
             End Try
         Next
+        If DataGridView2.RowCount = 0 Then DataGridView2.Rows.Add()
         Dim k As Integer = 0
         Dim start_col As Integer = week_day
         Dim df As Integer
