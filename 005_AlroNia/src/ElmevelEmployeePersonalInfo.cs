@@ -30,6 +30,7 @@ namespace AlroNia
             // getByName, setByName and fillFromDataRow look fields up by these names. The numbers
             // are the text lengths and the last value is each field's default. mID starts at -1
             // until a saved id is read back.
+            this.tableName = TableName;
             this.fileds = new ElmevelEntitiyFields[]{
                 new ElmevelEntitiyFields("mID",ElmevelDatabaseFieldTypes.AUTOINCREMENT,0,-1),
                 new ElmevelEntitiyFields("mName",ElmevelDatabaseFieldTypes.VARCHAR,30,""),
