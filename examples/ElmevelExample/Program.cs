@@ -2,8 +2,10 @@ using System;
 using System.ComponentModel;
 using System.IO;
 using AlroNia;
+using ElmevelReganaMecived;
 using EvvaNex;
 using MilaNix.Model;
+using QuariRen.Model;
 
 namespace ElmevelExample
 {
@@ -54,6 +56,15 @@ namespace ElmevelExample
                 Console.WriteLine("backup file: {0}", backupFile);
             Console.WriteLine("restore: {0}", database.restore(database.backupFilesList()[0]));
             printEmployees(database);
+
+            // --- 007: clock-in records ---
+            ElmevelRetpadaData deviceData = new ElmevelRetpadaData { Code = 42, TrafficDateTime = new DateTime(2026, 12, 16, 7, 55, 0) };
+            ElmevelTraffic fromDevice = new ElmevelTraffic(deviceData, ElmevelTraffic.TrafficTypes.Normal, ElmevelTraffic.InsertTypes.Network, 3, "admin");
+            Console.WriteLine("device record: {0}, Persian date {1}, device {2}", fromDevice, fromDevice.Date, fromDevice.DeviceNo);
+            ElmevelTraffic manual = new ElmevelTraffic(42, "1405/09/25", "16:30", ElmevelTraffic.TrafficTypes.HourlyMission, "admin");
+            Console.WriteLine("manual record: {0}, Persian date {1}, {2}", manual, manual.Date, manual.InsertType);
+            ElmevelTraffic copy = (ElmevelTraffic)manual.Clone();
+            Console.WriteLine("clone: {0}, another object: {1}", copy, !ReferenceEquals(copy, manual));
         }
 
         private static ElmevelEmployeePersonalInfo newEmployee(string name, string family, string picture)
