@@ -246,12 +246,26 @@ namespace BrireLor //-----  نباید تغییر کند
 
 
         /// <summary>
+        /// Mono asks IsInputKey a second time for the same key after PreProcessMessage has asked;
+        /// .NET asks no more once the answer was yes. So a key is acted on once a message.
+        /// </summary>
+        private bool _keyTaken;
+
+        public override bool PreProcessMessage(ref Message msg)
+        {
+            _keyTaken = false;
+            return base.PreProcessMessage(ref msg);
+        }
+
+        /// <summary>
         /// Keys handled here return true, so they reach the control as input instead of being used
         /// for navigation, and the field is then repainted. keyData includes modifiers, so e.g.
         /// Shift+Left falls to default.
         /// </summary>
         protected override bool IsInputKey(Keys keyData)
         {
+            if (_keyTaken)
+                return true;
             switch (keyData)
             {
                 case Keys.Left:
@@ -317,6 +331,7 @@ namespace BrireLor //-----  نباید تغییر کند
 
             }
             Invalidate();
+            _keyTaken = true;
             return true;
 
         }

@@ -323,12 +323,26 @@ namespace BrireLor
         }
 
         /// <summary>
+        /// Mono asks IsInputKey a second time for the same key after PreProcessMessage has asked;
+        /// .NET asks no more once the answer was yes. So a key is acted on once a message.
+        /// </summary>
+        private bool _keyTaken;
+
+        public override bool PreProcessMessage(ref Message msg)
+        {
+            _keyTaken = false;
+            return base.PreProcessMessage(ref msg);
+        }
+
+        /// <summary>
         /// Key actions run here, while the key is being classified. Returning true makes the
         /// control receive arrow, Enter and Page keys. Keys the control doesn't use go to the base
         /// class, so normal dialog handling still applies.
         /// </summary>
         protected override bool IsInputKey(Keys keyData)
         {
+            if (_keyTaken)
+                return true;
             switch (keyData)
             {
                 case Keys.Left:
@@ -399,6 +413,7 @@ namespace BrireLor
 
             this.Invalidate();
 
+            _keyTaken = true;
             return true;
         }
 
