@@ -1,0 +1,188 @@
+using System;
+using System.Diagnostics;
+using System.Linq;
+using System.Windows.Forms;
+using BrireLor;
+using Xunit;
+using static ElmevelTests.WinFormsHelpers;
+
+namespace ElmevelTests
+{
+    public class KeyActiveControlsTests : IDisposable
+    {
+        private readonly Form _host = new Form();
+
+        private T hosted<T>(T control) where T : Control
+        {
+            _host.Controls.Add(control);
+            _host.Show();
+            return control;
+        }
+
+        public void Dispose()
+        {
+            _host.Dispose();
+        }
+
+        private static bool suppressed(Control control, Keys key)
+        {
+            KeyEventArgs e = new KeyEventArgs(key);
+            Call(control, "OnKeyDown", e);
+            return e.SuppressKeyPress;
+        }
+
+        [Fact]
+        public void EnterAndPageKeys_AreTakenOnlyWhileEnabled()
+        {
+            foreach (dynamic control in new Control[] { new ElmevelKeyActiveTextBox(), new ElmevelKeyActiveComboBox(), new ElmevelKeyActiveNumericUpDown() })
+            {
+                Assert.True(suppressed(control, Keys.Return));
+                Assert.True(suppressed(control, Keys.PageDown));
+                Assert.True(suppressed(control, Keys.PageUp));
+                Assert.False(suppressed(control, Keys.A));
+                control.ElmevelEnterEnabled = false;
+                control.ElmevelPageUpPageDownEnabled = false;
+                Assert.False(suppressed(control, Keys.Return));
+                Assert.False(suppressed(control, Keys.PageDown));
+                Assert.False(suppressed(control, Keys.PageUp));
+            }
+        }
+
+        [Fact]
+        public void NumericUpDown_SelectsItsTextOnEntry()
+        {
+            ElmevelKeyActiveNumericUpDown number = hosted(new ElmevelKeyActiveNumericUpDown { Maximum = 1000, Value = 123 });
+            TextBox text = (TextBox)Find(number, c => c is TextBox);
+            text.Select(0, 0);
+            Call(number, "OnEnter", EventArgs.Empty);
+            Assert.Equal(3, text.SelectionLength);
+        }
+
+        [Fact]
+        public void DatePicker_TakesDigitsAndArrowsWithinRange()
+        {
+            ElmevelKeyActiveDatePicker picker = hosted(new ElmevelKeyActiveDatePicker { ElmevelDate = "1400/07/31" });
+            Assert.Equal("1400/07/30", picker.ElmevelDate);
+
+            Call(picker, "OnEnter", EventArgs.Empty);
+            foreach (Keys key in new[] { Keys.D2, Keys.D5, Keys.D0, Keys.D8, Keys.D1, Keys.D4, Keys.D0, Keys.NumPad3 })
+                Press(picker, key);
+            Assert.Equal("1403/08/25", picker.ElmevelDate);
+
+            picker.ElmevelDay = 1;
+            Press(picker, Keys.Down);
+            Assert.Equal("1403/08/30", picker.ElmevelDate);
+            Press(picker, Keys.Up);
+            Assert.Equal("1403/08/01", picker.ElmevelDate);
+            Press(picker, Keys.Right);
+            picker.ElmevelYear = 1450;
+            Press(picker, Keys.Up);
+            Assert.Equal("1300/08/01", picker.ElmevelDate);
+        }
+
+        [Fact]
+        public void DatePicker_CalendarButtonOpensTheMonthAndTakesThePickedDay()
+        {
+            ElmevelKeyActiveDatePicker picker = hosted(new ElmevelKeyActiveDatePicker { ElmevelDate = "1403/12/25" });
+            Call(Find(picker, c => c is Button), "OnClick", EventArgs.Empty);
+            frmDatePicker calendar = Application.OpenForms.OfType<frmDatePicker>().Single();
+            Assert.Equal("1403/12/25", calendar.ElmevelDate);
+            TableLayoutPanel days = Field<TableLayoutPanel>(calendar, "tblDays");
+            Assert.Equal(new TableLayoutPanelCellPosition(0, 0), days.GetCellPosition(Find(days, c => c.Text == "ش")));
+            // 1 Esfand 1403 is a Wednesday, the fifth column; 1403 is a leap year.
+            Assert.Equal(new TableLayoutPanelCellPosition(4, 1), days.GetCellPosition(Find(days, c => c.Text == "1")));
+            Assert.NotNull(Find(calendar, c => c.Text == "30"));
+
+            Field<Button>(calendar, "cmdNext").PerformClick();
+            Assert.Equal("فروردین 1404", Field<Label>(calendar, "lblMonth").Text);
+            ((Button)Find(calendar, c => c.Text == "9")).PerformClick();
+            Assert.Equal("1404/01/09", picker.ElmevelDate);
+            Assert.Empty(Application.OpenForms.OfType<frmDatePicker>());
+        }
+
+        [Fact]
+        public void TimePicker_TakesDigitsWithinRangeAndTellsEachChange()
+        {
+            ElmevelKeyActiveTimePicker picker = hosted(new ElmevelKeyActiveTimePicker { ElmevelTime = "7:5" });
+            Assert.Equal("07:05", picker.ElmevelTime);
+            int changes = 0;
+            picker.ElmevelChanged += (sender, e) => changes++;
+
+            Call(picker, "OnEnter", EventArgs.Empty);
+            foreach (Keys key in new[] { Keys.D4, Keys.D2, Keys.D1, Keys.D4 })
+                Press(picker, key);
+            Assert.Equal("14:42", picker.ElmevelTime);
+            Assert.Equal(4, changes);
+            Press(picker, Keys.D7);
+            Press(picker, Keys.D8);
+            Assert.Equal("14:59", picker.ElmevelTime);
+            Press(picker, Keys.Up);
+            Assert.Equal("15:59", picker.ElmevelTime);
+
+            picker.ElmevelMaxHours = 10;
+            picker.ElmevelHoure = 15;
+            Assert.Equal("10:59", picker.ElmevelTime);
+        }
+
+        [Fact]
+        public void TimePicker_SpinButtonRepeatsWhileHeld()
+        {
+            ElmevelKeyActiveTimePicker picker = hosted(new ElmevelKeyActiveTimePicker { ElmevelTime = "00:00" });
+            Call(picker, "OnEnter", EventArgs.Empty);
+            Button up = Field<Button>(picker, "btnUp");
+            using (Timer release = new Timer { Interval = 500 })
+            {
+                release.Tick += (sender, e) => Call(up, "OnMouseUp", new MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0));
+                release.Start();
+                Call(up, "OnMouseDown", new MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0));
+            }
+            Assert.InRange(picker.ElmevelMinute, 2, 6);
+            Call(Field<Button>(picker, "btnDown"), "OnMouseUp", new MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0));
+        }
+
+        [Fact]
+        public void MessageDialog_ClosesItselfAfterItsInterval()
+        {
+            using (frmElmevelMessageDialog dialog = new frmElmevelMessageDialog())
+            {
+                dialog.timerAutoClose.Interval = 300;
+                Stopwatch watch = Stopwatch.StartNew();
+                Assert.Equal(DialogResult.OK, dialog.ShowDialog());
+                Assert.InRange(watch.ElapsedMilliseconds, 250, 5000);
+            }
+            using (frmElmevelMessageDialog dialog = new frmElmevelMessageDialog())
+            {
+                Assert.Equal(DialogResult.Cancel, WhileShown(() => dialog.ShowDialog(), shown =>
+                {
+                    Stopwatch watch = Stopwatch.StartNew();
+                    while (watch.ElapsedMilliseconds < 300)
+                        Application.DoEvents();
+                    Assert.True(shown.Visible);
+                    shown.Close();
+                }));
+            }
+        }
+
+        [Fact]
+        public void OutsideAnElmevelProgram_ControlsStayPlain()
+        {
+            AppDomain plain = AppDomain.CreateDomain("Plain", null, AppDomain.CurrentDomain.SetupInformation);
+            try
+            {
+                plain.DoCallBack(makeControls);
+                Assert.Equal("False False False 0 0 False", plain.GetData("controls"));
+            }
+            finally
+            {
+                AppDomain.Unload(plain);
+            }
+        }
+
+        private static void makeControls()
+        {
+            AppDomain.CurrentDomain.SetData("controls", string.Join(" ", new ElmevelKeyActiveTextBox().ElmevelEnterEnabled,
+                new ElmevelKeyActiveComboBox().ElmevelPageUpPageDownEnabled, new ElmevelKeyActiveNumericUpDown().ElmevelEnterEnabled,
+                new ElmevelKeyActiveDatePicker().Controls.Count, new ElmevelKeyActiveTimePicker().Controls.Count, ElmevelProperties.IsInDesignMode()));
+        }
+    }
+}
