@@ -63,6 +63,8 @@ Public Class JaltetroTests
         popup.Button2.PerformClick()
         Assert.Equal({CStr(year), "اسفند"}, {popup.TextBox1.Text, popup.TextBox2.Text})
         Assert.Equal(_pc.GetDaysInMonth(year, 12), DaysShown(popup).Count)
+        Raise(popup, "OnKeyDown", New KeyEventArgs(Keys.Escape))
+        Assert.True(popup.IsDisposed)
     End Sub
 
     <Fact>
