@@ -231,7 +231,7 @@ namespace BrireLor
             // Taking focus first fires the Enter handler, which selects the minute field before
             // the first step.
             if (!this.Focused)
-                this.Focus();
+                this.Select();
 
             flagMouseDown = true;
 
@@ -260,7 +260,7 @@ namespace BrireLor
         {
             int sleep;
             if (!this.Focused)
-                this.Focus();
+                this.Select();
 
             flagMouseDown = true;
 

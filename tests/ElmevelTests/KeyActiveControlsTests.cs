@@ -128,7 +128,6 @@ namespace ElmevelTests
         public void TimePicker_SpinButtonRepeatsWhileHeld()
         {
             ElmevelKeyActiveTimePicker picker = hosted(new ElmevelKeyActiveTimePicker { ElmevelTime = "00:00" });
-            Call(picker, "OnEnter", EventArgs.Empty);
             Button up = Field<Button>(picker, "btnUp");
             using (Timer release = new Timer { Interval = 500 })
             {
