@@ -101,18 +101,7 @@ namespace BrireLor
             }
         }
 
-        protected override void Dispose(bool disposing)
-        {
-            if (disposing && (components != null))
-            {
-                components.Dispose();
-            }
-            base.Dispose(disposing);
-        }
-
         #region Windows Form Designer generated code
-
-        private System.ComponentModel.IContainer components = null;
 
         private System.Windows.Forms.Button cmdNext;
         private System.Windows.Forms.Button cmdPrevious;
