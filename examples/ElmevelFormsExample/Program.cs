@@ -39,7 +39,8 @@ namespace ElmevelFormsExample
             timTime.ElmevelChanged += (sender, e) => lblResult.Text = "ساعت: " + timTime.ElmevelTime;
             addControl(tblControls, "نام", new ElmevelKeyActiveTextBox());
             addControl(tblControls, "واحد", cboDepartment);
-            addControl(tblControls, "تعداد", new ElmevelKeyActiveNumericUpDown());
+            // Mono's NumericUpDown paints no text while its RightToLeft is Yes (inherited from the window).
+            addControl(tblControls, "تعداد", new ElmevelKeyActiveNumericUpDown { RightToLeft = RightToLeft.No });
             addControl(tblControls, "تاریخ", new ElmevelKeyActiveDatePicker { ElmevelDate = string.Format("{0}/{1}/{2}", ps.GetYear(DateTime.Now), ps.GetMonth(DateTime.Now), ps.GetDayOfMonth(DateTime.Now)) });
             addControl(tblControls, "ساعت", timTime);
             addButton("پیام خودکار", () =>
