@@ -183,7 +183,7 @@ Public Class date_grid
          "شهریور", "مهر", "آبان", "آذر", "دی", "بهمن", "اسفند"}
         Dim pc As New PersianCalendar
         Dim date1 As Date = mp & "/" & 1 & "/" & yp
-        dayinmonth = pc.GetDaysInMonth(date1.Year, date1.Month, PersianCalendar.PersianEra)
+        dayinmonth = pc.GetDaysInMonth(yp, mp, PersianCalendar.PersianEra)
         Dim dateblabla As Date
         dateblabla = mp & "/1" & "/" & yp
         Dim ddd As String = yp & "/" & mp & "/1"
@@ -217,7 +217,7 @@ Public Class date_grid
          "شهریور", "مهر", "آبان", "آذر", "دی", "بهمن", "اسفند"}
         Dim pc As New PersianCalendar
         Dim date1 As Date = mp & "/" & 1 & "/" & yp
-        dayinmonth = pc.GetDaysInMonth(date1.Year, date1.Month, PersianCalendar.PersianEra)
+        dayinmonth = pc.GetDaysInMonth(yp, mp, PersianCalendar.PersianEra)
         Dim dateblabla As Date
         dateblabla = mp & "/1" & "/" & yp
         Dim ddd As String = yp & "/" & mp & "/1"

@@ -68,6 +68,25 @@ Public Class JaltetroTests
     End Sub
 
     <Fact>
+    Public Sub Popup_MonthsKeepTheirLengthsUnderADayFirstCulture()
+        Dim culture As CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("en-GB")
+        Try
+            Dim popup As date_grid = OpenPopup()
+            Dim shown As Date = Now
+            For Each stepButton As Button In {popup.Button1, popup.Button2}
+                For i As Integer = 1 To 12
+                    stepButton.PerformClick()
+                    shown = _pc.AddMonths(shown, If(stepButton Is popup.Button1, 1, -1))
+                    Assert.Equal(_pc.GetDaysInMonth(_pc.GetYear(shown), _pc.GetMonth(shown)), DaysShown(popup).Count)
+                Next
+            Next
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Popup_DayClickWritesTheDateAndCloses()
         Dim popup As date_grid = OpenPopup()
         popup.Button2.PerformClick()
