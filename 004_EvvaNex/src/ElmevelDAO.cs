@@ -1,6 +1,7 @@
 using System;
 using System.Data;
 using System.ComponentModel;
+using System.Globalization;
 
 namespace EvvaNex
 {
@@ -145,7 +146,7 @@ namespace EvvaNex
 
                 if (inEntity.identifier.isQuotationNeed)
                     cause = string.Format("{0}'{1}'", cause, escapeQuotes(inEntity.identifier.value));
-                else cause = string.Format("{0}{1}", cause, inEntity.identifier.value);
+                else cause = string.Format(CultureInfo.InvariantCulture, "{0}{1}", cause, inEntity.identifier.value);
 
                 _dbWorker.SqlCommand = string.Format("DELETE FROM {0} {1}",
                                                      inEntity.tableName,
@@ -176,7 +177,7 @@ namespace EvvaNex
 
                 if (inEntity.identifier.isQuotationNeed)
                     cause = string.Format("{0}'{1}'", cause, escapeQuotes(inEntity.identifier.value));
-                else cause = string.Format("{0}{1}", cause, inEntity.identifier.value);
+                else cause = string.Format(CultureInfo.InvariantCulture, "{0}{1}", cause, inEntity.identifier.value);
 
                 string fields = "";
                 foreach (var item in inEntity.fileds)
@@ -186,7 +187,7 @@ namespace EvvaNex
 
                     if (item.isQuotationNeed)
                         fields += string.Format("{0}='{1}',", item.name, escapeQuotes(item.value));
-                    else fields += string.Format("{0}={1},", item.name, item.value);
+                    else fields += string.Format(CultureInfo.InvariantCulture, "{0}={1},", item.name, item.value);
                 }
 
                 if (fields.Length > 0)
@@ -230,7 +231,7 @@ namespace EvvaNex
 
                     if (item.isQuotationNeed)
                         values += string.Format("'{0}',", escapeQuotes(item.value));
-                    else values += string.Format("{0},", item.value);
+                    else values += string.Format(CultureInfo.InvariantCulture, "{0},", item.value);
                 }
 
                 if (fieldNames.Length > 0)

@@ -66,9 +66,9 @@ namespace EvvaNex
         /// <returns>Database File Exists Or Not</returns>
         public ElmevelCheckResults check()
         {
-            // Only the file name is checked, relative to the working directory, not the address
-            // used by the connection, backup and restore. The result is only NotExist or OK.
-            if (!File.Exists(_dbName))
+            // The file is looked for at the address used by the connection, backup and restore.
+            // The result is only NotExist or OK.
+            if (!File.Exists(string.Format("{0}\\{1}", _dbAddress, _dbName)))
                 return ElmevelCheckResults.NotExist;
             else
                 return ElmevelCheckResults.OK;

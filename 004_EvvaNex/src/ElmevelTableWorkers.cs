@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
+using System.Globalization;
 
 namespace EvvaNex
 {
@@ -69,7 +70,7 @@ namespace EvvaNex
 
                 if (item.isQuotationNeed)
                     fieldsAdd(item.name, string.Format("{0}", item.value));
-                else addParameters(item.name, string.Format("{0}", item.value));
+                else addParameters(item.name, string.Format(CultureInfo.InvariantCulture, "{0}", item.value));
             }
             insert();
         }

@@ -1,8 +1,10 @@
 using System;
 using System.ComponentModel;
 using System.Data;
+using System.Globalization;
 using System.IO;
 using System.Linq;
+using System.Threading;
 using AlroNia;
 using EvvaNex;
 using Xunit;
@@ -95,6 +97,42 @@ namespace ElmevelTests
             }
         }
 
+        private class Rate : ElmevelDatabaseEntitiesClass
+        {
+            public Rate()
+            {
+                tableName = "Rate";
+                fileds = new[] { new ElmevelEntitiyFields("id", ElmevelDatabaseFieldTypes.AUTOINCREMENT, 0, 1L),
+                                 new ElmevelEntitiyFields("amount", ElmevelDatabaseFieldTypes.LONG, 0, 2.5) };
+            }
+        }
+
+        [Fact]
+        public void Dao_WritesDecimalsUnderACommaCulture()
+        {
+            CultureInfo culture = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+            try
+            {
+                using (ElmevelDAO dao = new ElmevelDAO(_database))
+                using (ElmevelTableWorkers worker = new ElmevelTableWorkers("Rate", _database))
+                {
+                    Rate rate = new Rate();
+                    Assert.True(dao.createTable(rate), dao.errorMessage);
+                    Assert.True(dao.insert(rate), dao.errorMessage);
+                    rate.setByName("amount", 3.75);
+                    Assert.True(dao.edit(rate), dao.errorMessage);
+                    worker.insert(new Rate().fileds);
+                    Assert.True(dao.select("Rate", "amount IN (2.5, 3.75)", "id", out DataTable table));
+                    Assert.Equal(new object[] { 1L, 2L }, table.Rows.Cast<DataRow>().Select(row => row["id"]));
+                }
+            }
+            finally
+            {
+                Thread.CurrentThread.CurrentCulture = culture;
+            }
+        }
+
         [Fact]
         public void TableWorkers_InsertEditDeleteSelect()
         {
@@ -145,6 +183,12 @@ namespace ElmevelTests
             Assert.Equal(ElmevelCheckResults.NotExist, _database.check());
             createEmployeesTable();
             Assert.Equal(ElmevelCheckResults.OK, _database.check());
+            ElmevelDatabase elsewhere = new ElmevelDatabase("ElmevelDatabase.mdb", Path.Combine(_folder, "data"), ElmevelDatabaseTypes.ASCCESS);
+            Directory.CreateDirectory("data");
+            Assert.Equal(ElmevelCheckResults.NotExist, elsewhere.check());
+            File.Copy("ElmevelDatabase.mdb", Path.Combine("data", "ElmevelDatabase.mdb"));
+            File.Delete("ElmevelDatabase.mdb");
+            Assert.Equal(ElmevelCheckResults.OK, elsewhere.check());
         }
 
         [Fact]
