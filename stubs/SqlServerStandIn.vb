@@ -69,6 +69,10 @@ Namespace Global.System.Data.SqlClient
         Public Sub AddWithValue(ByVal parameterName As String, ByVal value As Object)
             Values.Add(New KeyValuePair(Of String, Object)(parameterName, value))
         End Sub
+
+        Public Sub Clear()
+            Values.Clear()
+        End Sub
     End Class
 
     ''' <summary>
@@ -79,6 +83,12 @@ Namespace Global.System.Data.SqlClient
 
         Friend Sub New(ByVal hasRows As Boolean)
             Me.HasRows = hasRows
+        End Sub
+
+        ''' <summary>
+        ''' Nothing stays open to release.
+        ''' </summary>
+        Public Sub Close()
         End Sub
     End Class
 End Namespace

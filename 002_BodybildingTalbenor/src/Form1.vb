@@ -26,6 +26,7 @@ Public Class Form1
             ' This must run before @codosv is added, because it sets the value field that the
             ' parameter reads.
             Call randimaiz()
+            If value = 0 Then Exit Sub
             ' SqlClient matches parameters by name, so it does not matter that this one is added
             ' after @dataosv.
             com.Parameters.AddWithValue("@codosv", Trim(value))
@@ -33,14 +34,15 @@ Public Class Form1
             con.Open()
             com.ExecuteNonQuery()
             con.Close()
-            Label7.Visible = True
             Button2.Enabled = True
             Button1.Enabled = True
 
             ' The form is cleared only after a successful insert; on an error the entries stay for
-            ' another try.
+            ' another try. The success label is shown after the clearing, which hides it.
             Call empty()
+            Label7.Visible = True
         Catch ex As Exception
+            con.Close()
             MsgBox(ex.Message)
         End Try
     End Sub
@@ -64,13 +66,18 @@ Public Class Form1
             com.Parameters.AddWithValue("@codosv", CStr(value))
             Dim red3 As SqlDataReader
             red3 = com.ExecuteReader
-            If (red3.HasRows = True) Then
+            Do While (red3.HasRows = True)
+                red3.Close()
                 value = k.Next(a, b)
-
-            End If
+                com.Parameters.Clear()
+                com.Parameters.AddWithValue("@codosv", CStr(value))
+                red3 = com.ExecuteReader
+            Loop
             con3.Close()
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "خطا")
+            ' No checked number: Button1 does not save.
+            value = 0
         End Try
     End Sub
 
@@ -95,7 +102,7 @@ Public Class Form1
     End Sub
 
     Private Sub txt_tel_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txt_tel.KeyPress
-        If Not IsNumeric(e.KeyChar) And e.KeyChar <> Convert.ToChar(Keys.Back) And e.KeyChar <> Convert.ToChar(Keys.Delete) Then
+        If Not IsNumeric(e.KeyChar) And e.KeyChar <> Convert.ToChar(Keys.Back) And e.KeyChar <> Convert.ToChar(127) Then
             e.Handled = True
         End If
     End Sub
@@ -126,7 +133,7 @@ Public Class Form1
     End Sub
 
     Private Sub txt_cod_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txt_cod.KeyPress
-        If Not IsNumeric(e.KeyChar) And e.KeyChar <> Convert.ToChar(Keys.Back) And e.KeyChar <> Convert.ToChar(Keys.Delete) Then
+        If Not IsNumeric(e.KeyChar) And e.KeyChar <> Convert.ToChar(Keys.Back) And e.KeyChar <> Convert.ToChar(127) Then
             e.Handled = True
         End If
     End Sub

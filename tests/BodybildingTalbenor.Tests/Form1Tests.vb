@@ -19,6 +19,46 @@ Public Class Form1Tests
         IO.Directory.Delete(_dataDirectory, True)
     End Sub
 
+    ''' <summary>
+    ''' Makes the database as the first save would, then runs more SQL on it.
+    ''' </summary>
+    Private Sub Prepare(ByVal sql As String)
+        Using con As New SqliteConnection("Data Source=" & IO.Path.Combine(_dataDirectory, "Database.mdf"))
+            con.Open()
+            Using com As New SqliteCommand(IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Database.sql")) & sql, con)
+                com.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    Private Function Scalar(ByVal sql As String) As Object
+        Using con As New SqliteConnection("Data Source=" & IO.Path.Combine(_dataDirectory, "Database.mdf"))
+            con.Open()
+            Using com As New SqliteCommand(sql, con)
+                Return com.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Clicks Button1 and closes the error message boxes it shows; gives how many there were.
+    ''' </summary>
+    Private Function SaveClosingMessages() As Integer
+        Dim messages As Integer = 0
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       Dim box As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f IsNot _form)
+                                       If box IsNot Nothing Then
+                                           messages += 1
+                                           box.Close()
+                                       End If
+                                   End Sub
+            timer.Start()
+            _form.Button1.PerformClick()
+        End Using
+        Return messages
+    End Function
+
     Private Sub Fill(ByVal name As String, ByVal family As String, ByVal tel As String)
         _form.txt_name.Text = name
         _form.txt_family.Text = family
@@ -55,6 +95,27 @@ Public Class Form1Tests
         Assert.Equal(PersianToday(), rows(1)(4))
         Assert.Equal(rows(1)(3), _form.Label8.Text)
         Assert.Equal("", _form.txt_name.Text & _form.txt_family.Text & _form.txt_cod.Text & _form.txt_addres.Text & _form.txt_tel.Text)
+    End Sub
+
+    <Fact>
+    Public Sub Button1_DrawsAgainUntilTheNumberIsUnused()
+        ' Every number but the ten multiples of 900 is taken.
+        Prepare("WITH RECURSIVE n(v) AS (SELECT 1000 UNION ALL SELECT v + 1 FROM n WHERE v < 9999) INSERT INTO hoviat (codosv) SELECT v FROM n WHERE v % 900 <> 0;")
+        Fill("Ali", "Rezaei", "09120000001")
+        _form.Button1.PerformClick()
+        Assert.Equal(0, CInt(_form.Label8.Text) Mod 900)
+        Assert.Equal(1L, Scalar("select count(*) from hoviat where codosv = '" & _form.Label8.Text & "'"))
+    End Sub
+
+    <Fact>
+    Public Sub Button1_SavesAgainAfterARefusedSave()
+        Prepare("CREATE TRIGGER refuse BEFORE INSERT ON hoviat WHEN NEW.tel = '0' BEGIN SELECT RAISE(ABORT, 'refused'); END;")
+        Fill("Ali", "Rezaei", "0")
+        Assert.Equal(1, SaveClosingMessages())
+        Assert.Equal("Ali", _form.txt_name.Text)
+        _form.txt_tel.Text = "09120000001"
+        Assert.Equal(0, SaveClosingMessages())
+        Assert.Equal(1L, Scalar("select count(*) from hoviat"))
     End Sub
 
     <Fact>
