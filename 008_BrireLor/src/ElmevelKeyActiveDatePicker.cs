@@ -563,6 +563,8 @@ namespace BrireLor //-----  نباید تغییر کند
                 _selectedItem = SelectedItems.Month;
             else if (_yearrect.Contains(e.Location) || _yearrect.X>e.Location.X)
                 _selectedItem = SelectedItems.Year;
+            // A clicked field starts afresh with the next digit.
+            _oldSelectedItem = SelectedItems.None;
             checkValues();
             Invalidate();
         }

@@ -181,6 +181,7 @@ namespace BrireLor
             this.btnUp.Image = BrireLor.Properties.Resources.up;
             this.btnUp.MouseDown += new MouseEventHandler(btnUp_MouseDown);
             this.btnUp.MouseUp += new MouseEventHandler(btns_MouseUp);
+            this.btnUp.MouseCaptureChanged += new EventHandler(btns_MouseCaptureChanged);
             this.Controls.Add(btnUp);
 
             this.btnDown = new myButton();
@@ -188,7 +189,11 @@ namespace BrireLor
             this.btnDown.Image = BrireLor.Properties.Resources.down;
             this.btnDown.MouseDown += new MouseEventHandler(btnDown_MouseDown);
             this.btnDown.MouseUp += new MouseEventHandler(btns_MouseUp);
+            this.btnDown.MouseCaptureChanged += new EventHandler(btns_MouseCaptureChanged);
             this.Controls.Add(btnDown);
+
+            // The size was set before the buttons existed, so they are laid out once here.
+            ElmevelTimePicker_Resize(this, EventArgs.Empty);
         }
 
         #endregion constructor
@@ -225,6 +230,14 @@ namespace BrireLor
             this.flagMouseDown = false;
         }
 
+        /// <summary>
+        /// Capture lost while a button is held (another window took it) brings no MouseUp.
+        /// </summary>
+        private void btns_MouseCaptureChanged(object sender, EventArgs e)
+        {
+            this.flagMouseDown = false;
+        }
+
         private void btnDown_MouseDown(object sender, MouseEventArgs e)
         {
             int sleep;
@@ -237,8 +250,8 @@ namespace BrireLor
 
             sleep = 250;
 
-            // This loop repeats while the button is held. DoEvents lets the MouseUp handler clear
-            // flagMouseDown. The first repeat comes after 250 ms and each later one after 100 ms.
+            // This loop repeats while the button is held. DoEvents lets the MouseUp or
+            // MouseCaptureChanged handler clear flagMouseDown. The first repeat comes after 250 ms and each later one after 100 ms.
             while (flagMouseDown)
             {
                 this.doUpDownKey(Keys.Down);
@@ -357,7 +370,10 @@ namespace BrireLor
                         _selectedItem = (SelectedItems)_selectedItem + 1;
                     }
                     else
+                    {
+                        _oldSelectedItem = _selectedItem;
                         _selectedItem = SelectedItems.Hour;
+                    }
                     checkValues();
                     break;
 
@@ -543,6 +559,8 @@ namespace BrireLor
                 if (_hourrect.Contains(e.Location) || _hourrect.X > e.Location.X)
                     _selectedItem = SelectedItems.Hour;
             }
+            // A clicked field starts afresh with the next digit.
+            _oldSelectedItem = SelectedItems.None;
 
             this.Invalidate();
         }

@@ -1,5 +1,6 @@
 using System;
 using System.Diagnostics;
+using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
 using BrireLor;
@@ -80,6 +81,30 @@ namespace ElmevelTests
             Assert.Equal("1300/08/01", picker.ElmevelDate);
         }
 
+        private static void press(Control picker, params Keys[] keys)
+        {
+            foreach (Keys key in keys)
+                Press(picker, key);
+        }
+
+        private static void clickField(Control picker, string rectangle)
+        {
+            picker.Refresh();
+            Rectangle field = Field<Rectangle>(picker, rectangle);
+            Call(picker, "OnMouseDown", new MouseEventArgs(MouseButtons.Left, 1, field.X + field.Width / 2, field.Y + field.Height / 2, 0));
+        }
+
+        [Fact]
+        public void DatePicker_AClickBackOnAFieldStartsItAfresh()
+        {
+            ElmevelKeyActiveDatePicker picker = hosted(new ElmevelKeyActiveDatePicker { ElmevelDate = "1403/08/25" });
+            Call(picker, "OnEnter", EventArgs.Empty);
+            press(picker, Keys.D2, Keys.D5, Keys.D0, Keys.D7);
+            clickField(picker, "_monthrect");
+            press(picker, Keys.D0, Keys.D9);
+            Assert.Equal("1403/09/25", picker.ElmevelDate);
+        }
+
         [Fact]
         public void DatePicker_CalendarButtonOpensTheMonthAndTakesThePickedDay()
         {
@@ -125,10 +150,25 @@ namespace ElmevelTests
         }
 
         [Fact]
+        public void TimePicker_ArrowsOrAClickBackOnAFieldStartItAfresh()
+        {
+            ElmevelKeyActiveTimePicker picker = hosted(new ElmevelKeyActiveTimePicker { ElmevelTime = "14:30" });
+            Call(picker, "OnEnter", EventArgs.Empty);
+            press(picker, Keys.Left, Keys.Right, Keys.Right, Keys.D1, Keys.D0);
+            Assert.Equal("10:30", picker.ElmevelTime);
+
+            press(picker, Keys.D4, Keys.D5);
+            clickField(picker, "_minuterect");
+            press(picker, Keys.D1, Keys.D2);
+            Assert.Equal("10:12", picker.ElmevelTime);
+        }
+
+        [Fact]
         public void TimePicker_SpinButtonRepeatsWhileHeld()
         {
             ElmevelKeyActiveTimePicker picker = hosted(new ElmevelKeyActiveTimePicker { ElmevelTime = "00:00" });
             Button up = Field<Button>(picker, "btnUp");
+            Assert.Equal(new Rectangle(2, 2, 16, 9), up.Bounds);
             using (Timer release = new Timer { Interval = 500 })
             {
                 release.Tick += (sender, e) => Call(up, "OnMouseUp", new MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0));
