@@ -263,48 +263,50 @@ namespace AlroNia
 
             try
             {
-                ElmevelDAO li = new ElmevelDAO(inElmevelDatabase);
-                System.Data.DataTable tblTmp;
-                // Each value is passed through escapeSqlText before it goes inside the quotes, so
-                // a single quote in a name or path doubles instead of ending the literal. A record
-                // matches only when name, family and picture are all equal.
-                if (li.select(TableName, string.Format("(mName='{0}' AND mFamily='{1}' AND mPicture='{2}')", escapeSqlText(inPersonalInfo.getByName("mName").value), escapeSqlText(inPersonalInfo.getByName("mFamily").value), escapeSqlText(inPersonalInfo.getByName("mPicture").value)), "", out tblTmp) == true)
+                using (ElmevelDAO li = new ElmevelDAO(inElmevelDatabase))
                 {
-                    if (tblTmp.Rows.Count > 0)
+                    System.Data.DataTable tblTmp;
+                    // Each value is passed through escapeSqlText before it goes inside the quotes, so
+                    // a single quote in a name or path doubles instead of ending the literal. A record
+                    // matches only when name, family and picture are all equal.
+                    if (li.select(TableName, string.Format("(mName='{0}' AND mFamily='{1}' AND mPicture='{2}')", escapeSqlText(inPersonalInfo.getByName("mName").value), escapeSqlText(inPersonalInfo.getByName("mFamily").value), escapeSqlText(inPersonalInfo.getByName("mPicture").value)), "", out tblTmp) == true)
                     {
-                        ElmevelEmployeePersonalInfo itmTmp = new ElmevelEmployeePersonalInfo();
-                        // Several saved records can share the same name, family and picture, so
-                        // the last row returned is taken. Which row is last depends on the order
-                        // the select gives back, because no sort text is passed.
-                        itmTmp.fillFromDataRow(tblTmp.Rows[tblTmp.Rows.Count - 1]);
-                        // The id is read through a converter with -1 as the fallback, so a value
-                        // that cannot be parsed still returns true but with outItm = -1. Callers
-                        // should check the id as well as the result.
-                        outItm = ElmevelSafeConverters.StringToLong(itmTmp.getByName("mID").value.ToString(), -1);
+                        if (tblTmp.Rows.Count > 0)
+                        {
+                            ElmevelEmployeePersonalInfo itmTmp = new ElmevelEmployeePersonalInfo();
+                            // Several saved records can share the same name, family and picture, so
+                            // the last row returned is taken. Which row is last depends on the order
+                            // the select gives back, because no sort text is passed.
+                            itmTmp.fillFromDataRow(tblTmp.Rows[tblTmp.Rows.Count - 1]);
+                            // The id is read through a converter with -1 as the fallback, so a value
+                            // that cannot be parsed still returns true but with outItm = -1. Callers
+                            // should check the id as well as the result.
+                            outItm = ElmevelSafeConverters.StringToLong(itmTmp.getByName("mID").value.ToString(), -1);
 
-                        return true;
+                            return true;
+                        }
+                        else
+                        {
+                            // No record with this name, family and picture exists. The message names
+                            // only the name and family, not the picture that was also used in the
+                            // match.
+                            errorMessage = string.Format("({0}){1} {2} {3}",
+                               typeof(ElmevelEmployeePersonalInfo),
+                               "employee not found. name=",
+                               inPersonalInfo.getByName("mName").value,
+                               inPersonalInfo.getByName("mFamily").value
+                               );
+                            return false;
+                        }
                     }
                     else
                     {
-                        // No record with this name, family and picture exists. The message names
-                        // only the name and family, not the picture that was also used in the
-                        // match.
-                        errorMessage = string.Format("({0}){1} {2} {3}",
-                           typeof(ElmevelEmployeePersonalInfo),
-                           "employee not found. name=",
-                           inPersonalInfo.getByName("mName").value,
-                           inPersonalInfo.getByName("mFamily").value
-                           );
+                        errorMessage = string.Format("({0}){1}",
+                            typeof(ElmevelEmployeePersonalInfo),
+                            li.errorMessage
+                            );
                         return false;
                     }
-                }
-                else
-                {
-                    errorMessage = string.Format("({0}){1}",
-                        typeof(ElmevelEmployeePersonalInfo),
-                        li.errorMessage
-                        );
-                    return false;
                 }
             }
             catch (Exception ex)

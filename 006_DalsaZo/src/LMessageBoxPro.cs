@@ -610,6 +610,7 @@ namespace DalsaZo
 
                 Button1.Text = inButton1Text;
                 Width = (int)g.MeasureString(inButton1Text, this.Font).Width + ButtonConst.TEXT_MARGIN;
+                g.Dispose();
                 if (Width < ButtonConst.MIN_WIDTH) Width = ButtonConst.MIN_WIDTH;
                 Button1.Width = Width;
                 Button1.Left = Position_X;
