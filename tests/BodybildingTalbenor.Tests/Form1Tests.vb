@@ -19,12 +19,17 @@ Public Class Form1Tests
         IO.Directory.Delete(_dataDirectory, True)
     End Sub
 
+    Private Function OpenDatabase() As SqliteConnection
+        Dim con As New SqliteConnection("Data Source=" & IO.Path.Combine(_dataDirectory, "Database.mdf"))
+        con.Open()
+        Return con
+    End Function
+
     ''' <summary>
     ''' Makes the database as the first save would, then runs more SQL on it.
     ''' </summary>
     Private Sub Prepare(ByVal sql As String)
-        Using con As New SqliteConnection("Data Source=" & IO.Path.Combine(_dataDirectory, "Database.mdf"))
-            con.Open()
+        Using con As SqliteConnection = OpenDatabase()
             Using com As New SqliteCommand(IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Database.sql")) & sql, con)
                 com.ExecuteNonQuery()
             End Using
@@ -32,8 +37,7 @@ Public Class Form1Tests
     End Sub
 
     Private Function Scalar(ByVal sql As String) As Object
-        Using con As New SqliteConnection("Data Source=" & IO.Path.Combine(_dataDirectory, "Database.mdf"))
-            con.Open()
+        Using con As SqliteConnection = OpenDatabase()
             Using com As New SqliteCommand(sql, con)
                 Return com.ExecuteScalar()
             End Using
@@ -80,8 +84,7 @@ Public Class Form1Tests
         _form.Button1.PerformClick()
 
         Dim rows As New List(Of String())
-        Using con As New SqliteConnection("Data Source=" & IO.Path.Combine(_dataDirectory, "Database.mdf"))
-            con.Open()
+        Using con As SqliteConnection = OpenDatabase()
             Using com As New SqliteCommand("select name, family, tel, codosv, dataosv from hoviat", con), reader = com.ExecuteReader()
                 While reader.Read()
                     rows.Add({reader.GetString(0), reader.GetString(1), reader.GetString(2), reader.GetString(3), reader.GetString(4)})
@@ -104,7 +107,7 @@ Public Class Form1Tests
         Fill("Ali", "Rezaei", "09120000001")
         _form.Button1.PerformClick()
         Assert.Equal(0, CInt(_form.Label8.Text) Mod 900)
-        Assert.Equal(1L, Scalar("select count(*) from hoviat where codosv = '" & _form.Label8.Text & "'"))
+        Assert.Equal(_form.Label8.Text, Scalar("select group_concat(codosv) from hoviat where codosv % 900 = 0"))
     End Sub
 
     <Fact>

@@ -66,8 +66,7 @@ namespace ElmevelTests
             Assert.Equal("1400/07/30", picker.ElmevelDate);
 
             Call(picker, "OnEnter", EventArgs.Empty);
-            foreach (Keys key in new[] { Keys.D2, Keys.D5, Keys.D0, Keys.D8, Keys.D1, Keys.D4, Keys.D0, Keys.NumPad3 })
-                Press(picker, key);
+            Press(picker, Keys.D2, Keys.D5, Keys.D0, Keys.D8, Keys.D1, Keys.D4, Keys.D0, Keys.NumPad3);
             Assert.Equal("1403/08/25", picker.ElmevelDate);
 
             picker.ElmevelDay = 1;
@@ -79,12 +78,6 @@ namespace ElmevelTests
             picker.ElmevelYear = 1450;
             Press(picker, Keys.Up);
             Assert.Equal("1300/08/01", picker.ElmevelDate);
-        }
-
-        private static void press(Control picker, params Keys[] keys)
-        {
-            foreach (Keys key in keys)
-                Press(picker, key);
         }
 
         private static void clickField(Control picker, string rectangle)
@@ -99,9 +92,9 @@ namespace ElmevelTests
         {
             ElmevelKeyActiveDatePicker picker = hosted(new ElmevelKeyActiveDatePicker { ElmevelDate = "1403/08/25" });
             Call(picker, "OnEnter", EventArgs.Empty);
-            press(picker, Keys.D2, Keys.D5, Keys.D0, Keys.D7);
+            Press(picker, Keys.D2, Keys.D5, Keys.D0, Keys.D7);
             clickField(picker, "_monthrect");
-            press(picker, Keys.D0, Keys.D9);
+            Press(picker, Keys.D0, Keys.D9);
             Assert.Equal("1403/09/25", picker.ElmevelDate);
         }
 
@@ -134,8 +127,7 @@ namespace ElmevelTests
             picker.ElmevelChanged += (sender, e) => changes++;
 
             Call(picker, "OnEnter", EventArgs.Empty);
-            foreach (Keys key in new[] { Keys.D4, Keys.D2, Keys.D1, Keys.D4 })
-                Press(picker, key);
+            Press(picker, Keys.D4, Keys.D2, Keys.D1, Keys.D4);
             Assert.Equal("14:42", picker.ElmevelTime);
             Assert.Equal(4, changes);
             Press(picker, Keys.D7);
@@ -154,12 +146,12 @@ namespace ElmevelTests
         {
             ElmevelKeyActiveTimePicker picker = hosted(new ElmevelKeyActiveTimePicker { ElmevelTime = "14:30" });
             Call(picker, "OnEnter", EventArgs.Empty);
-            press(picker, Keys.Left, Keys.Right, Keys.Right, Keys.D1, Keys.D0);
+            Press(picker, Keys.Left, Keys.Right, Keys.Right, Keys.D1, Keys.D0);
             Assert.Equal("10:30", picker.ElmevelTime);
 
-            press(picker, Keys.D4, Keys.D5);
+            Press(picker, Keys.D4, Keys.D5);
             clickField(picker, "_minuterect");
-            press(picker, Keys.D1, Keys.D2);
+            Press(picker, Keys.D1, Keys.D2);
             Assert.Equal("10:12", picker.ElmevelTime);
         }
 

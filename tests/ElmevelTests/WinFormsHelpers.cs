@@ -23,12 +23,15 @@ namespace ElmevelTests
         }
 
         /// <summary>
-        /// A key as the message loop hands it on: WM_KEYDOWN through PreProcessControlMessage.
+        /// Keys as the message loop hands them on: WM_KEYDOWN through PreProcessControlMessage.
         /// </summary>
-        public static void Press(Control target, Keys key)
+        public static void Press(Control target, params Keys[] keys)
         {
-            Message msg = Message.Create(target.Handle, 0x100, (IntPtr)key, IntPtr.Zero);
-            target.PreProcessControlMessage(ref msg);
+            foreach (Keys key in keys)
+            {
+                Message msg = Message.Create(target.Handle, 0x100, (IntPtr)key, IntPtr.Zero);
+                target.PreProcessControlMessage(ref msg);
+            }
         }
 
         /// <summary>
