@@ -1,7 +1,7 @@
 using System;
 using ElmevelCatalyser;
 using System.ComponentModel;
-using ElmevelReganaMecived;
+using ElmevelDeviceReader;
 
 namespace QuariRen.Model
 {
@@ -126,12 +126,12 @@ namespace QuariRen.Model
         /// describe the same moment. DeviceDateTime and ID keep their defaults, and inDateUser is
         /// not stored.
         /// </summary>
-        public ElmevelTraffic(ElmevelRetpadaData inIRetpadaData, TrafficTypes inTrafficType, InsertTypes inInsertType,
+        public ElmevelTraffic(ElmevelDeviceData inDeviceData, TrafficTypes inTrafficType, InsertTypes inInsertType,
             int inDeviceNo, string inDateUser)
         {
-            this.Code = inIRetpadaData.Code;
-            this.Date = ElmevelDateFunctions.GregorianToPersian(inIRetpadaData.TrafficDateTime, true);
-            this.TrafficDateTime = inIRetpadaData.TrafficDateTime;
+            this.Code = inDeviceData.Code;
+            this.Date = ElmevelDateFunctions.GregorianToPersian(inDeviceData.TrafficDateTime, true);
+            this.TrafficDateTime = inDeviceData.TrafficDateTime;
             this.TrafficType = inTrafficType;
             this.DeviceNo = inDeviceNo;
             // New records always start as Normal, whichever constructor is used.

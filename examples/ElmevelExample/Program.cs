@@ -2,7 +2,7 @@ using System;
 using System.ComponentModel;
 using System.IO;
 using AlroNia;
-using ElmevelReganaMecived;
+using ElmevelDeviceReader;
 using EvvaNex;
 using MilaNix.Model;
 using QuariRen.Model;
@@ -58,7 +58,7 @@ namespace ElmevelExample
             printEmployees(database);
 
             // --- 007: clock-in records ---
-            ElmevelRetpadaData deviceData = new ElmevelRetpadaData { Code = 42, TrafficDateTime = new DateTime(2026, 12, 16, 7, 55, 0) };
+            ElmevelDeviceData deviceData = new ElmevelDeviceData { Code = 42, TrafficDateTime = new DateTime(2026, 12, 16, 7, 55, 0) };
             ElmevelTraffic fromDevice = new ElmevelTraffic(deviceData, ElmevelTraffic.TrafficTypes.Normal, ElmevelTraffic.InsertTypes.Network, 3, "admin");
             Console.WriteLine("device record: {0}, Persian date {1}, device {2}", fromDevice, fromDevice.Date, fromDevice.DeviceNo);
             ElmevelTraffic manual = new ElmevelTraffic(42, "1405/09/25", "16:30", ElmevelTraffic.TrafficTypes.HourlyMission, "admin");

@@ -1,6 +1,6 @@
 using System;
 using ElmevelCatalyser;
-using ElmevelReganaMecived;
+using ElmevelDeviceReader;
 using QuariRen.Model;
 using Xunit;
 
@@ -13,7 +13,7 @@ namespace ElmevelTests
         [Fact]
         public void FromDeviceData_DateIsThePersianDateOfItsTime()
         {
-            ElmevelRetpadaData data = new ElmevelRetpadaData { Code = 42, TrafficDateTime = Moment };
+            ElmevelDeviceData data = new ElmevelDeviceData { Code = 42, TrafficDateTime = Moment };
             ElmevelTraffic traffic = new ElmevelTraffic(data, ElmevelTraffic.TrafficTypes.HourlyVacation, ElmevelTraffic.InsertTypes.USBFash, 3, "admin");
 
             Assert.Equal("1402/03/07", traffic.Date);

@@ -1,11 +1,11 @@
 using System;
 
-namespace ElmevelReganaMecived
+namespace ElmevelDeviceReader
 {
     /// <summary>
     /// One record read from a clock device.
     /// </summary>
-    public class ElmevelRetpadaData
+    public class ElmevelDeviceData
     {
         public Int64 Code { get; set; }
 
