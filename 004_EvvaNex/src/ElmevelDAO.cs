@@ -15,12 +15,12 @@ namespace EvvaNex
 
         public string errorMessage
         {
-            get => errorMessage1;
+            get => _errorMessage;
 
-            private set => errorMessage1 = value;
+            private set => _errorMessage = value;
         }
 
-        string errorMessage1;
+        string _errorMessage;
         #endregion
 
         #region constructors & properties
@@ -76,8 +76,6 @@ namespace EvvaNex
 
                 _dbWorker.SqlCommand = string.Format("SELECT * FROM {0} {1} {2}", entity.tableName, inWHERE, inORDER);
 
-                entity = null;
-
                 if (!_dbWorker.ExecuteReader(out DataTable dt))
                 {
                     errorMessage = string.Format("({0}){1}", this, _dbWorker.errorMessage);
@@ -88,11 +86,11 @@ namespace EvvaNex
 
                 foreach (DataRow dr in dt.Rows)
                 {
-                    var entity2 = new T();
+                    var rowEntity = new T();
 
-                    entity2.fillFromDataRow(dr);
+                    rowEntity.fillFromDataRow(dr);
 
-                    outList.Add(entity2);
+                    outList.Add(rowEntity);
                 }
 
                 return true;
@@ -278,7 +276,7 @@ namespace EvvaNex
 
                     cmd += " NOT NULL ";
 
-                    if ((object)item == (object)inEntity.identifier)
+                    if (item == inEntity.identifier)
                         cmd += " PRIMARY KEY ";
                 }
 

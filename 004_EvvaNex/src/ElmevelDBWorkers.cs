@@ -9,8 +9,8 @@ namespace EvvaNex
         #region GlobalVariables
         public string errorMessage
         {
-            get => errorMessage1;
-            private set => errorMessage1 = value;
+            get => _errorMessage;
+            private set => _errorMessage = value;
         }
         private readonly IDbConnection _connction = null;
 
@@ -103,7 +103,7 @@ namespace EvvaNex
         }
         #endregion
 
-        private string errorMessage1;
+        private string _errorMessage;
         private string sqlCommand;
 
         #region IDisposible

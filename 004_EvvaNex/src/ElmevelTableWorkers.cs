@@ -14,15 +14,15 @@ namespace EvvaNex
 
         public string errorMessage
         {
-            get => errorMessage1;
+            get => _errorMessage;
 
-            private set => errorMessage1 = value;
+            private set => _errorMessage = value;
         }
 
         public string tableName
         {
-            get => tableName1;
-            set => tableName1 = value;
+            get => _tableName;
+            set => _tableName = value;
         }
 
         public ElmevelTableWorkers(string inTableName, ElmevelDatabase inDatabase)
@@ -57,13 +57,13 @@ namespace EvvaNex
             _parameters.Clear();
         }
 
-        #region balfsdf
-        public void insert(ElmevelEntitiyFields[] inSalary)
+        #region Data Access
+        public void insert(ElmevelEntitiyFields[] inFields)
         {
             // The fields replace the parameters; AUTOINCREMENT is left to the database, as in
             // ElmevelDAO.insert.
             _parameters.Clear();
-            foreach (var item in inSalary)
+            foreach (var item in inFields)
             {
                 if (item.type == ElmevelDatabaseFieldTypes.AUTOINCREMENT)
                     continue;
@@ -238,8 +238,8 @@ namespace EvvaNex
             }
         }
 
-        private string tableName1;
-        private string errorMessage1;
+        private string _tableName;
+        private string _errorMessage;
         #endregion
 
 
