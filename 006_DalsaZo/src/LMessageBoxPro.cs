@@ -369,9 +369,8 @@ namespace DalsaZo
             //-------------------------
             private void _frmMessageDialog_KeyPress(object sender, KeyPressEventArgs e)
             {
-                // 27 is the Escape character. Escape always yields CANCEL, whichever buttons are
-                // shown.
-                if (e.KeyChar == 27)
+                // Escape always yields CANCEL, whichever buttons are shown.
+                if (e.KeyChar == (char)Keys.Escape)
                 {
                     _result = result.CANCEL;
                     DialogResult = System.Windows.Forms.DialogResult.Cancel;
@@ -584,37 +583,37 @@ namespace DalsaZo
                 // 86. Button1 is always placed, and 43 pixels are left after it. Three
                 // minimum-width buttons need 10+86+10+86+10+86+43 = 331 pixels.
                 int Position_X = ButtonConst.GAP;
-                int Width = 0;
+                int buttonWidth = 0;
 
                 if (inButton3Text != null)
                 {
                     Button3.Text = inButton3Text;
-                    Width = (int)g.MeasureString(inButton3Text, this.Font).Width + ButtonConst.TEXT_MARGIN;
-                    if (Width < ButtonConst.MIN_WIDTH) Width = ButtonConst.MIN_WIDTH;
-                    Button3.Width = Width;
+                    buttonWidth = (int)g.MeasureString(inButton3Text, this.Font).Width + ButtonConst.TEXT_MARGIN;
+                    if (buttonWidth < ButtonConst.MIN_WIDTH) buttonWidth = ButtonConst.MIN_WIDTH;
+                    Button3.Width = buttonWidth;
                     Button3.Left = Position_X;
-                    Position_X += Width + ButtonConst.GAP;
+                    Position_X += buttonWidth + ButtonConst.GAP;
                     Button3.Visible = true;
                 }
 
                 if (inButton2Text != null)
                 {
                     Button2.Text = inButton2Text;
-                    Width = (int)g.MeasureString(inButton2Text, this.Font).Width + ButtonConst.TEXT_MARGIN;
-                    if (Width < ButtonConst.MIN_WIDTH) Width = ButtonConst.MIN_WIDTH;
-                    Button2.Width = Width;
+                    buttonWidth = (int)g.MeasureString(inButton2Text, this.Font).Width + ButtonConst.TEXT_MARGIN;
+                    if (buttonWidth < ButtonConst.MIN_WIDTH) buttonWidth = ButtonConst.MIN_WIDTH;
+                    Button2.Width = buttonWidth;
                     Button2.Left = Position_X;
-                    Position_X += Width + ButtonConst.GAP;
+                    Position_X += buttonWidth + ButtonConst.GAP;
                     Button2.Visible = true;
                 }
 
                 Button1.Text = inButton1Text;
-                Width = (int)g.MeasureString(inButton1Text, this.Font).Width + ButtonConst.TEXT_MARGIN;
+                buttonWidth = (int)g.MeasureString(inButton1Text, this.Font).Width + ButtonConst.TEXT_MARGIN;
                 g.Dispose();
-                if (Width < ButtonConst.MIN_WIDTH) Width = ButtonConst.MIN_WIDTH;
-                Button1.Width = Width;
+                if (buttonWidth < ButtonConst.MIN_WIDTH) buttonWidth = ButtonConst.MIN_WIDTH;
+                Button1.Width = buttonWidth;
                 Button1.Left = Position_X;
-                Position_X += Width + ButtonConst.LEFT;
+                Position_X += buttonWidth + ButtonConst.LEFT;
 
                 // Position_X is a client width, so SumBorderSize is added to get the form width.
                 if (Position_X > this.ClientRectangle.Width)
@@ -699,9 +698,9 @@ namespace DalsaZo
         public static result show(string inMainMessage, string inTitle, string inDetailMessage, string inButton1, string inButton2, string inButton3, iconType inIcon)
         {
             // Disposing the form also disposes its sound worker.
-            using (_frmMessageDialog _F = new _frmMessageDialog())
+            using (_frmMessageDialog dialog = new _frmMessageDialog())
             {
-                return _F.ShowDialog(inMainMessage, inDetailMessage, inTitle, inButton1, inButton2, inButton3, inIcon);
+                return dialog.ShowDialog(inMainMessage, inDetailMessage, inTitle, inButton1, inButton2, inButton3, inIcon);
             }
         }
     }
