@@ -10,17 +10,17 @@ namespace BrireLor
 
         public ElmevelKeyActiveComboBox()
         {
-            System.Boolean isInDesignMode = ElmevelProperties.IsInDesignMode();
+            bool isKeyActive = ElmevelProperties.IsInDesignMode();
 
-            if (isInDesignMode == false)
+            if (isKeyActive == false)
             {
                 // This is true only when the domain name starts with "ELMEVEL", in any case;
                 // IndexOf returns 0 then and -1 when absent.
-                isInDesignMode = System.String.Equals(AppDomain.CurrentDomain.FriendlyName.ToUpper().IndexOf("ELMEVEL"), 0);
+                isKeyActive = AppDomain.CurrentDomain.FriendlyName.ToUpper().IndexOf("ELMEVEL") == 0;
 
                 // When neither check matches, both flags stay false, so every key falls through to
                 // the base handler, and components stays null.
-                if (isInDesignMode == false)
+                if (isKeyActive == false)
                     return;
             }
 
@@ -30,9 +30,9 @@ namespace BrireLor
             ElmevelPageUpPageDownEnabled = true;
         }
 
-        System.Boolean _enterEnabled;
-        [CategoryAttribute("ElmevelProperties")]
-        public System.Boolean ElmevelEnterEnabled
+        bool _enterEnabled;
+        [Category("ElmevelProperties")]
+        public bool ElmevelEnterEnabled
         {
             get
             {
@@ -44,9 +44,9 @@ namespace BrireLor
             }
         }
 
-        System.Boolean _pageUpPageDownEnabled;
-        [CategoryAttribute("ElmevelProperties")]
-        public System.Boolean ElmevelPageUpPageDownEnabled
+        bool _pageUpPageDownEnabled;
+        [Category("ElmevelProperties")]
+        public bool ElmevelPageUpPageDownEnabled
         {
             get
             {

@@ -3,7 +3,6 @@ using System.ComponentModel;
 using System.Globalization;
 using System.Windows.Forms;
 using System.Drawing;
-using System.Resources;
 namespace BrireLor //-----  نباید تغییر کند
 {   
     /// <summary>
@@ -69,7 +68,7 @@ namespace BrireLor //-----  نباید تغییر کند
                 DoubleBuffered = true;
                 ElmevelEnterEnabled = true;
                 ElmevelPageUpPageDownEnabled = true;
-                myButton cmdCalendar = new myButton();
+                CalendarButton cmdCalendar = new CalendarButton();
 
                 cmdCalendar.Image = Properties.Resources.CalendarCmd;
                 cmdCalendar.Width = 25;
@@ -83,9 +82,9 @@ namespace BrireLor //-----  نباید تغییر کند
         /// Not selectable and not a tab stop, so clicking it leaves keyboard focus on the date
         /// field and Tab skips it.
         /// </summary>
-        class myButton : Button {
+        class CalendarButton : Button {
         
-            public myButton() {
+            public CalendarButton() {
                 SetStyle(ControlStyles.Selectable, false);
                 TabStop = false;
                 FlatStyle = FlatStyle.Flat;
@@ -188,12 +187,12 @@ namespace BrireLor //-----  نباید تغییر کند
         {
             checkValues();
             Invalidate();
-            // Only one pop-up is open at a time. frm_FormClosed clears the field.
+            // Only one pop-up is open at a time. frmCalendar_FormClosed clears the field.
             if (frmCalendar != null) return;
             frmCalendar = new frmDatePicker();
             
             frmCalendar.ElmevelDate = ElmevelDate;
-            frmCalendar.FormClosed += frm_FormClosed;
+            frmCalendar.FormClosed += frmCalendar_FormClosed;
 
             // Opens just below the button in screen coordinates. If it would pass the bottom of
             // the primary screen's working area, it is moved above the button instead.
@@ -211,7 +210,7 @@ namespace BrireLor //-----  نباید تغییر کند
 
         }
 
-        void frm_FormClosed(object sender, FormClosedEventArgs e)
+        void frmCalendar_FormClosed(object sender, FormClosedEventArgs e)
         {
             // Only an OK result copies the chosen date back. The date is read before Dispose.
             if (frmCalendar.DialogResult == DialogResult.OK)
@@ -489,32 +488,32 @@ namespace BrireLor //-----  نباید تغییر کند
                 
             // Field widths are measured from the digit "2": two digits for day and month, one for
             // each slash, four for the year.
-            SizeF q = g.MeasureString("2", Font);
+            SizeF sz = g.MeasureString("2", Font);
 
-            float textTop = (Height - q.Height)/2;
+            float textTop = (Height - sz.Height)/2;
 
                 // Laid out leftwards from 6 px inside the right edge. The rectangles are kept for
                 // hit-testing in MouseDown.
                 Rectangle rct = new Rectangle(ClientRectangle.Width - 6, 3, 0, ClientRectangle.Height - 6);
-                rct.Width = (int)(q.Width*2);
+                rct.Width = (int)(sz.Width*2);
                 rct.Offset(-rct.Width, 0);
                 drawFromRight(_day.ToString(), g, rct, textTop, _selectedItem == SelectedItems.Day);
                 _dayrect = rct;
 
-                rct.Width = (int)q.Width;
+                rct.Width = (int)sz.Width;
                 rct.Offset(-rct.Width, 0);
                 drawFromRight("/", g, rct, textTop, false);
 
-                rct.Width = (int)(q.Width*2);
+                rct.Width = (int)(sz.Width*2);
                 rct.Offset(-rct.Width, 0);
                 drawFromRight(_month.ToString(), g, rct, textTop, _selectedItem == SelectedItems.Month);
                 _monthrect = rct;
 
-                 rct.Width = (int)q.Width;
+                 rct.Width = (int)sz.Width;
                 rct.Offset(-rct.Width, 0);
                 drawFromRight ("/", g, rct, textTop, false);
 
-                rct.Width = (int)(q.Width * 4);
+                rct.Width = (int)(sz.Width * 4);
                 rct.Offset(-rct.Width, 0);
                 drawFromRight(_year.ToString(), g, rct, textTop, _selectedItem == SelectedItems.Year);
                 _yearrect = rct;

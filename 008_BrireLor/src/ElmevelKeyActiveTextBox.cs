@@ -1,7 +1,6 @@
 using System;
 using System.Windows.Forms;
 using System.ComponentModel;
-using BrireLor;
 namespace BrireLor
 {
 	public class ElmevelKeyActiveTextBox : TextBox

@@ -8,11 +8,11 @@ namespace BrireLor
 {
     public class ElmevelKeyActiveTimePicker : UserControl
     {
-        #region MyButton
+        #region SpinButton
 
-        private class myButton : Button
+        private class SpinButton : Button
         {
-            public myButton()
+            public SpinButton()
             {
                 // The spin buttons never take focus, so the control keeps keyboard input and its
                 // field selection while they are clicked.
@@ -35,8 +35,8 @@ namespace BrireLor
 
         private Rectangle _hourrect;
         private Rectangle _minuterect;
-        private myButton btnUp;
-        private myButton btnDown;
+        private SpinButton btnUp;
+        private SpinButton btnDown;
 
         private bool _flgRefreshUI = true;
         private Brush _selectedBrush = SystemBrushes.Highlight;
@@ -80,13 +80,13 @@ namespace BrireLor
                 // The value is read as "h:m". A missing minute part gives 0, and any part that
                 // fails to parse also gives 0. Both values are clamped, so "7:5" reads back as
                 // "07:05".
-                string[] i = value.Split(':');
+                string[] parts = value.Split(':');
                 int h = 0;
                 int m = 0;
 
-                int.TryParse(i[0], out h);
-                if (i.Length > 1)
-                    int.TryParse(i[1], out m);
+                int.TryParse(parts[0], out h);
+                if (parts.Length > 1)
+                    int.TryParse(parts[1], out m);
 
                 this.elmevelSetTime(h, m);
             }
@@ -177,14 +177,14 @@ namespace BrireLor
 
             //Create ScrollButtons
 
-            this.btnUp = new myButton();
+            this.btnUp = new SpinButton();
             this.btnUp.Image = BrireLor.Properties.Resources.up;
             this.btnUp.MouseDown += new MouseEventHandler(btnUp_MouseDown);
             this.btnUp.MouseUp += new MouseEventHandler(btns_MouseUp);
             this.btnUp.MouseCaptureChanged += new EventHandler(btns_MouseCaptureChanged);
             this.Controls.Add(btnUp);
 
-            this.btnDown = new myButton();
+            this.btnDown = new SpinButton();
             this.btnDown.Width = btnUp.Width;
             this.btnDown.Image = BrireLor.Properties.Resources.down;
             this.btnDown.MouseDown += new MouseEventHandler(btnDown_MouseDown);
@@ -326,7 +326,7 @@ namespace BrireLor
                 _oldSelectedItem = _selectedItem;
                 // This relies on the enum order None, Hour, Minute. Stepping back from Minute
                 // lands on Hour.
-                _selectedItem = (SelectedItems)_selectedItem - 1;
+                _selectedItem = _selectedItem - 1;
             }
             else
             {
@@ -367,7 +367,7 @@ namespace BrireLor
                     if (_selectedItem != SelectedItems.Minute)
                     {
                         _oldSelectedItem = _selectedItem;
-                        _selectedItem = (SelectedItems)_selectedItem + 1;
+                        _selectedItem = _selectedItem + 1;
                     }
                     else
                     {
@@ -438,24 +438,24 @@ namespace BrireLor
             // Digit keys are named like D5 or NumPad5. Single-character names such as A are
             // rejected here. Other names containing D, such as Down, fail the parse and return
             // false.
-            string i = keyData.ToString();
-            if (i.Length < 2) return false;
+            string textKeyData = keyData.ToString();
+            if (textKeyData.Length < 2) return false;
 
-            int result = -1;
+            int digit = -1;
 
-            if (i.IndexOf("NumPad") > -1)
+            if (textKeyData.IndexOf("NumPad") > -1)
             {
-                if (!int.TryParse(i.Replace("NumPad", ""), out result))
+                if (!int.TryParse(textKeyData.Replace("NumPad", ""), out digit))
                     return false;
             }
 
-            if (i.IndexOf("D") > -1)
+            if (textKeyData.IndexOf("D") > -1)
             {
-                if (!int.TryParse(i.Replace("D", ""), out result))
+                if (!int.TryParse(textKeyData.Replace("D", ""), out digit))
                     return false;
             }
 
-            if (result == -1) return false;
+            if (digit == -1) return false;
 
             // Digit entry writes the fields directly and calls the setters with refresh off, so
             // exactly one change event is raised at the end of the method. IsInputKey does the
@@ -469,14 +469,14 @@ namespace BrireLor
                     // Marking the field as the old one makes the next digit append.
                     if (_oldSelectedItem != _selectedItem)
                     {
-                        _minute = result;
+                        _minute = digit;
                         _oldSelectedItem = _selectedItem;
                     }
                     else
                     {
                         // The second minute digit is appended and then clamped by the setter, so 7
                         // then 8 gives 78, stored as 59. The focus then moves back to Hour.
-                        _minute = (_minute * 10) + result;
+                        _minute = (_minute * 10) + digit;
                         this.ElmevelMinute = _minute;
                         goNextField();
                     }
@@ -489,7 +489,7 @@ namespace BrireLor
                         _oldSelectedItem = _selectedItem;
                     }
 
-                    _hour = (_hour * 10) + result;
+                    _hour = (_hour * 10) + digit;
                     // An hour is committed once it has as many digits as ElmevelMaxHours. With
                     // the maximum at 23, typing 1 leaves 1 pending, and then 4 commits 14. Typing
                     // 3 then 5 gives 35, which the setter clamps to 23. Either way the focus then
@@ -565,7 +565,7 @@ namespace BrireLor
             this.Invalidate();
         }
 
-        private void drawFromRight(string inText, Graphics g, Rectangle inRect, float inTextTop, Boolean isSelected)
+        private void drawFromRight(string inText, Graphics g, Rectangle inRect, float inTextTop, bool isSelected)
         {
             // The extra pixel keeps right-aligned text from touching the rectangle edge.
             int stringwidth = ((int)g.MeasureString(inText, this.Font).Width) + 1;
