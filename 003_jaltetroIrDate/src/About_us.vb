@@ -17,16 +17,16 @@ Public NotInheritable Partial Class About_us
     Private Sub About_us_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
 
     End Sub
-    Private parent_2 As date_grid
-    Public Property setParent1() As date_grid
+    Private parent_grid As date_grid
+    Public Property setParent() As date_grid
         Get
-            Return parent_2
+            Return parent_grid
         End Get
         Set(ByVal value As date_grid)
-            parent_2 = value
+            parent_grid = value
         End Set
     End Property
-    Public Sub SS()
+    Public Sub FocusForm()
         Me.Focus()
     End Sub
 End Class

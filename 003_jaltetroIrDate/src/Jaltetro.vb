@@ -1,19 +1,18 @@
 Public Class Jaltetro
     Dim date_now As Date
-    Dim mfirst As String
     Private Sub PictureBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox1.Click
         date_grid.Close()
-        Dim hhd As Integer
+        Dim screen_x As Integer
         If Parent.RightToLeft = True Then
-            hhd = Parent.PointToScreen(Me.Location).X
+            screen_x = Parent.PointToScreen(Me.Location).X
         Else
-            hhd = Parent.PointToScreen(Me.Location).X
+            screen_x = Parent.PointToScreen(Me.Location).X
         End If
         ' Location is relative to Parent, so it is converted to screen coordinates; adding Height
         ' places the picker just below the box. Parent must not be Nothing here.
-        Dim mdddd As Integer = Parent.PointToScreen(Me.Location).Y + Me.Height
-        date_grid._x = hhd
-        date_grid._y = mdddd
+        Dim screen_y As Integer = Parent.PointToScreen(Me.Location).Y + Me.Height
+        date_grid._x = screen_x
+        date_grid._y = screen_y
         date_grid.setParent = Me
         date_grid.Show()
     End Sub
@@ -35,7 +34,7 @@ Public Class Jaltetro
         End If
         Ir_Date.Text = farsi.GetYear(Me.date_now) & "/" & mmaah & "/" & rooz
     End Sub
-    Private Sub Jaltetro87_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Jaltetro_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Time of day is dropped, so the shown date is today's local calendar date.
         Me.date_now = Now.Date
         shamsi()
@@ -43,7 +42,6 @@ Public Class Jaltetro
         Me.IrDate = Ir_Date.Text
         Me.Height = 22
         Dim width As Int16 = Me.Width
-        Dim height As Int16 = Me.Height
 
         Ir_Date.Width = width - 18
         Ir_Date.Height = 21
@@ -52,12 +50,11 @@ Public Class Jaltetro
         Ir_Date.BringToFront()
     End Sub
 
-    Private Sub Jaltetro87_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
+    Private Sub Jaltetro_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
         ' Height is forced back to 22 on every resize.
         Me.Height = 22
         ' A width above 32767 overflows this Int16 conversion.
         Dim width As Int16 = Me.Width
-        Dim height As Int16 = Me.Height
         Ir_Date.Width = width - 18
         Ir_Date.Height = 22
         PictureBox1.Height = 22
@@ -89,16 +86,16 @@ Public Class Jaltetro
 
     Private Sub Ir_Date_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Ir_Date.KeyDown
         If e.KeyCode = Keys.Down Then
-            Dim hhd As Integer
+            Dim screen_x As Integer
 
             If Parent.RightToLeft = True Then
-                hhd = Parent.PointToScreen(Me.Location).X
+                screen_x = Parent.PointToScreen(Me.Location).X
             Else
-                hhd = Parent.PointToScreen(Me.Location).X
+                screen_x = Parent.PointToScreen(Me.Location).X
             End If
-            Dim mdddd As Integer = Parent.PointToScreen(Me.Location).Y + Me.Height
-            date_grid._x = hhd
-            date_grid._y = mdddd
+            Dim screen_y As Integer = Parent.PointToScreen(Me.Location).Y + Me.Height
+            date_grid._x = screen_x
+            date_grid._y = screen_y
             date_grid.setParent = Me
             date_grid.Show()
         End If

@@ -39,9 +39,7 @@ Public Class date_grid
         yp = pc.GetYear(date_now)
         mp = pc.GetMonth(date_now)
         dp = pc.GetDayOfMonth(date_now)
-        Dim date_ir As String = yp & "/" & mp & "/" & dp
         dayinmonth = pc.GetDaysInMonth(yp, mp, PersianCalendar.PersianEra)
-        Dim month_first As Date = pc.GetYear(date_now) & "/" & pc.GetMonth(date_now) & "/1"
         day_now = pc.GetDayOfMonth(date_now)
         Dim m As Integer = pc.GetDayOfWeek(date_now)
         ' Moves date_now back to day 1 of the Persian month. For example, day 15 subtracts 14
@@ -182,17 +180,12 @@ Public Class date_grid
         Dim str_month() As String = {"فروردین", "اردیبهشت", "خرداد", "تیر", "مرداد", _
          "شهریور", "مهر", "آبان", "آذر", "دی", "بهمن", "اسفند"}
         Dim pc As New PersianCalendar
-        Dim date1 As Date = mp & "/" & 1 & "/" & yp
         dayinmonth = pc.GetDaysInMonth(yp, mp, PersianCalendar.PersianEra)
-        Dim dateblabla As Date
-        dateblabla = mp & "/1" & "/" & yp
-        Dim ddd As String = yp & "/" & mp & "/1"
-        mfirst = MILADI(ddd)
+        mfirst = MILADI(yp & "/" & mp & "/1")
         ' yp, mp and dp are read back from the Gregorian date, so they match what MILADI produced.
         yp = pc.GetYear(mfirst)
         mp = pc.GetMonth(mfirst)
         dp = pc.GetDayOfMonth(mfirst)
-        dateblabla = yp & "/" & mp & "/" & 1
         week_day = mfirst.DayOfWeek
         If week_day = DayOfWeek.Saturday Then
             week_day = 0
@@ -216,16 +209,11 @@ Public Class date_grid
         Dim str_month() As String = {"فروردین", "اردیبهشت", "خرداد", "تیر", "مرداد", _
          "شهریور", "مهر", "آبان", "آذر", "دی", "بهمن", "اسفند"}
         Dim pc As New PersianCalendar
-        Dim date1 As Date = mp & "/" & 1 & "/" & yp
         dayinmonth = pc.GetDaysInMonth(yp, mp, PersianCalendar.PersianEra)
-        Dim dateblabla As Date
-        dateblabla = mp & "/1" & "/" & yp
-        Dim ddd As String = yp & "/" & mp & "/1"
-        mfirst = MILADI(ddd)
+        mfirst = MILADI(yp & "/" & mp & "/1")
         yp = pc.GetYear(mfirst)
         mp = pc.GetMonth(mfirst)
         dp = pc.GetDayOfMonth(mfirst)
-        dateblabla = yp & "/" & mp & "/" & 1
         week_day = mfirst.DayOfWeek
         If week_day = DayOfWeek.Saturday Then
             week_day = 0
@@ -303,7 +291,7 @@ Public Class date_grid
 
     Private Sub Label4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label4.Click
         BOL_SHOW = True
-        About_us.setParent1 = Me
+        About_us.setParent = Me
         About_us.Show()
     End Sub
 
