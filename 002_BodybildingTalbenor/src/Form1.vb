@@ -59,7 +59,6 @@ Public Class Form1
             b = Integer.Parse(a.ToString + "0")
             Dim k As New Random
             value = k.Next(a, b)
-            com = New SqlCommand
             con3.Open()
             com.Connection = con3
             com.CommandText = "select codosv from hoviat where codosv=@codosv"
